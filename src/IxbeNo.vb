@@ -246,10 +246,10 @@ Public Class IxbeNo
         Dim result As String = ""
 
         regResult.Add("<REGCHECK>")
-        regResult.Add("<NAME>" & node.Item("NAME").InnerText & "</NAME>")
-        regResult.Add("<LOCATION>" & node.Item("LOCATION").InnerText & "</LOCATION>")
-        regResult.Add("<PATH>" & node.Item("PATH").InnerText & "</PATH>")
-        regResult.Add("<SEARCH_TYPE>" & node.Item("SEARCH_TYPE").InnerText & "</SEARCH_TYPE>")
+        regResult.Add("<NAME>" & SecurityElement.Escape(node.Item("NAME").InnerText) & "</NAME>")
+        regResult.Add("<LOCATION>" & SecurityElement.Escape(node.Item("LOCATION").InnerText) & "</LOCATION>")
+        regResult.Add("<PATH>" & SecurityElement.Escape(node.Item("PATH").InnerText) & "</PATH>")
+        regResult.Add("<SEARCH_TYPE>" & SecurityElement.Escape(node.Item("SEARCH_TYPE").InnerText) & "</SEARCH_TYPE>")
 
         Try
             ' Get the correct registry key
@@ -328,12 +328,17 @@ Public Class IxbeNo
     Private Sub scanReg(ByVal sKey As RegistryKey)
         ' Scan for values in the key
         Dim vName As String
+        Dim vValue As Object
         ' The recursion nests one KEY element per subkey, so the report mirrors the registry tree.
         ' Each subkey is closed as soon as its own subtree is done.
-        regResult.Add("<KEY><FOUND_KEY>" & sKey.Name & "</FOUND_KEY>")
+        regResult.Add("<KEY><FOUND_KEY>" & SecurityElement.Escape(sKey.Name) & "</FOUND_KEY>")
         For Each vName In sKey.GetValueNames
-            ' Add value with name and value
-            Call regResult.Add("<FOUND_VALUE>" & vName & " = " & CType(sKey.GetValue(vName, "< unknown value >"), String) & "</FOUND_VALUE>")
+            ' Add value with name and value. Multi-string and binary values are arrays, which
+            ' have no conversion to String: their items are joined first.
+            vValue = sKey.GetValue(vName, "< unknown value >")
+            If TypeOf vValue Is String() Then vValue = String.Join(", ", CType(vValue, String()))
+            If TypeOf vValue Is Byte() Then vValue = BitConverter.ToString(CType(vValue, Byte()))
+            Call regResult.Add("<FOUND_VALUE>" & SecurityElement.Escape(vName & " = " & CType(vValue, String)) & "</FOUND_VALUE>")
         Next
 
         ' Scan for sub-keys
@@ -362,9 +367,9 @@ Public Class IxbeNo
         Dim found As Boolean = False
 
         gacResult.Add("<GACCHECK>")
-        gacResult.Add("<NAME>" & node.Item("NAME").InnerText & "</NAME>")
-        gacResult.Add("<ASSEMBLYNAME>" & node.Item("ASSEMBLYNAME").InnerText & "</ASSEMBLYNAME>")
-        gacResult.Add("<REQUIREDVERSION>" & node.Item("REQUIREDVERSION").InnerText & "</REQUIREDVERSION>")
+        gacResult.Add("<NAME>" & SecurityElement.Escape(node.Item("NAME").InnerText) & "</NAME>")
+        gacResult.Add("<ASSEMBLYNAME>" & SecurityElement.Escape(node.Item("ASSEMBLYNAME").InnerText) & "</ASSEMBLYNAME>")
+        gacResult.Add("<REQUIREDVERSION>" & SecurityElement.Escape(node.Item("REQUIREDVERSION").InnerText) & "</REQUIREDVERSION>")
 
         Try
             ' Get assembly path, using raw string, this must be done due to the organization of
@@ -380,7 +385,7 @@ Public Class IxbeNo
                 files = assemblyPath.GetDirectories
                 Dim i As Integer
                 For i = 0 To files.Length - 1
-                    gacResult.Add("<FOUND>" & files(i).FullName & "</FOUND>")
+                    gacResult.Add("<FOUND>" & SecurityElement.Escape(files(i).FullName) & "</FOUND>")
 
                     ' <VERSION> + __ + <PKEY>
                     Dim temp As String = files(i).Name
@@ -427,9 +432,9 @@ Public Class IxbeNo
         Dim result As String = ""
 
         fileResult.Add("<FILECHECK>")
-        fileResult.Add("<NAME>" & node.Item("NAME").InnerText & "</NAME>")
-        fileResult.Add("<PATH>" & node.Item("PATH").InnerText & "</PATH>")
-        fileResult.Add("<SEARCH_TYPE>" & node.Item("SEARCH_TYPE").InnerText & "</SEARCH_TYPE>")
+        fileResult.Add("<NAME>" & SecurityElement.Escape(node.Item("NAME").InnerText) & "</NAME>")
+        fileResult.Add("<PATH>" & SecurityElement.Escape(node.Item("PATH").InnerText) & "</PATH>")
+        fileResult.Add("<SEARCH_TYPE>" & SecurityElement.Escape(node.Item("SEARCH_TYPE").InnerText) & "</SEARCH_TYPE>")
 
         Try
             ' Get the path
@@ -458,8 +463,9 @@ Public Class IxbeNo
                 End If
             ElseIf node.Item("SEARCH_TYPE").InnerText = "Exists" Then
                 ' *** Check exists ***
+                ' FileInfo.Exists is False for a directory, so a directory is looked for as well.
                 Dim filePath As New FileInfo(searchPath)
-                If filePath.Exists Then
+                If filePath.Exists OrElse Directory.Exists(searchPath) Then
                     ' Add information about file ok
                     Call scanItem.setInfo(ScanElement.scanStatus.CheckOk, "File/directory found!")
                     Call fileResult.Add("<RESULT>File/directory found</RESULT>")
@@ -483,7 +489,7 @@ Public Class IxbeNo
     ''' Walks the whole tree and nests one DIRECTORY element per folder.
     ''' </summary>
     Private Sub scanDir(ByVal sDir As DirectoryInfo)
-        fileResult.Add("<DIRECTORY><FOUND_DIR>" & sDir.FullName & "</FOUND_DIR>")
+        fileResult.Add("<DIRECTORY><FOUND_DIR>" & SecurityElement.Escape(sDir.FullName) & "</FOUND_DIR>")
 
         Dim files() As FileInfo
         Dim dirs() As DirectoryInfo
@@ -493,7 +499,7 @@ Public Class IxbeNo
         ' List available files
         files = sDir.GetFiles
         For Each file In files
-            fileResult.Add("<FOUND_FILE>" & file.FullName & "</FOUND_FILE>")
+            fileResult.Add("<FOUND_FILE>" & SecurityElement.Escape(file.FullName) & "</FOUND_FILE>")
         Next
 
         ' Scan in subdirectories

@@ -100,15 +100,16 @@ Public Class IxbeNoTests
     <Fact>
     Public Sub FullRunShowsEveryCheckAndWritesTheReport()
         Using key As RegistryKey = makeKey(Registry.CurrentUser, "Software\ElreTiaTest\FullRun")
-            key.SetValue("alpha", "one")
-            key.CreateSubKey("Sub").SetValue("beta", "two")
+            key.SetValue("alpha", "one & two")
+            key.SetValue("list", {"one", "two"}, RegistryValueKind.MultiString)
+            key.CreateSubKey("Sub").SetValue("bytes", New Byte() {1, 2, 10}, RegistryValueKind.Binary)
         End Using
         Dim gac As String = root & "windows/assembly/GAC_MSIL/ElreTiaTest.Gac/"
         makeFolder(gac & "1.0.0.0__0123456789abcdef")
         makeFolder(gac & "2.0.0.0__0123456789abcdef")
         Dim files As String = Path.Combine(appPath, "FullRunFiles")
         makeFolder(Path.Combine(files, "sub"))
-        File.WriteAllText(Path.Combine(files, "a.txt"), "a")
+        File.WriteAllText(Path.Combine(files, "a & b.txt"), "a")
         File.WriteAllText(Path.Combine(files, "sub", "b.txt"), "b")
 
         Dim ctl As IxbeNo = runDiagnostic("FullRun",
@@ -116,7 +117,7 @@ Public Class IxbeNoTests
                 <REGCHECK><NAME>Keys</NAME><LOCATION>Current user</LOCATION><PATH>Software\ElreTiaTest\FullRun</PATH><SEARCH_TYPE>List keys</SEARCH_TYPE></REGCHECK>
                 <GACCHECK><NAME>Library</NAME><ASSEMBLYNAME>ElreTiaTest.Gac</ASSEMBLYNAME><REQUIREDVERSION>1.0.0.0</REQUIREDVERSION><PATH>GAC_MSIL</PATH></GACCHECK>
                 <FILECHECK><NAME>Folder</NAME><PATH><%= files %></PATH><SEARCH_TYPE>List files</SEARCH_TYPE></FILECHECK>
-                <FILECHECK><NAME>There</NAME><PATH><%= Path.Combine(files, "a.txt") %></PATH><SEARCH_TYPE>Exists</SEARCH_TYPE></FILECHECK>
+                <FILECHECK><NAME>There</NAME><PATH><%= Path.Combine(files, "a & b.txt") %></PATH><SEARCH_TYPE>Exists</SEARCH_TYPE></FILECHECK>
                 <FILECHECK><NAME>Gone</NAME><PATH><%= Path.Combine(files, "gone.txt") %></PATH><SEARCH_TYPE>Exists</SEARCH_TYPE></FILECHECK>
             </DIAGNOSTIC>)
 
@@ -135,13 +136,13 @@ Public Class IxbeNoTests
         Assert.Single(report.<SYSTEM_RESULT>.<OPERATING_SYSTEM>)
         Assert.Single(report.<SYSTEM_RESULT>.<SERVICE_PACK>)
         Dim keys As IEnumerable(Of XElement) = report.<REGCHECK_RESULT>.<REGCHECK>.<KEY>
-        Assert.Equal("alpha = one", keys.<FOUND_VALUE>.Value)
-        Assert.Equal("beta = two", keys.<KEY>.<FOUND_VALUE>.Value)
+        Assert.Equal({"alpha = one & two", "list = one, two"}, keys.<FOUND_VALUE>.Select(Function(v) v.Value).OrderBy(Function(v) v))
+        Assert.Equal("bytes = 01-02-0A", keys.<KEY>.<FOUND_VALUE>.Value)
         Dim gacCheck As IEnumerable(Of XElement) = report.<GACCHECK_RESULT>.<GACCHECK>
         Assert.Equal(2, gacCheck.<FOUND>.Count())
         Assert.Equal("Resource found", gacCheck.<RESULT>.Value)
         Dim fileChecks As IEnumerable(Of XElement) = report.<FILECHECK_RESULT>.<FILECHECK>
-        Assert.EndsWith("a.txt", fileChecks.<DIRECTORY>.<FOUND_FILE>.Value)
+        Assert.EndsWith("a & b.txt", fileChecks.<DIRECTORY>.<FOUND_FILE>.Value)
         Assert.EndsWith("b.txt", fileChecks.<DIRECTORY>.<DIRECTORY>.<FOUND_FILE>.Value)
         Assert.Equal({"Files listed", "File/directory found", "File/directory missing"}, fileChecks.<RESULT>.Select(Function(r) r.Value))
     End Sub
@@ -185,12 +186,14 @@ Public Class IxbeNoTests
                 <REGCHECK><NAME>Exists</NAME><LOCATION>Current user</LOCATION><PATH>Software</PATH><SEARCH_TYPE>Exists</SEARCH_TYPE></REGCHECK>
                 <GACCHECK><NAME>Library</NAME><ASSEMBLYNAME>ElreTiaTest.Gac</ASSEMBLYNAME><REQUIREDVERSION>1.0.0.0</REQUIREDVERSION><PATH>GAC_MSIL</PATH></GACCHECK>
                 <FILECHECK><NAME>Ini</NAME><PATH>%Windows%ElreTiaTest.ini</PATH><SEARCH_TYPE>Exists</SEARCH_TYPE></FILECHECK>
+                <FILECHECK><NAME>Folder</NAME><PATH>%Windows%</PATH><SEARCH_TYPE>Exists</SEARCH_TYPE></FILECHECK>
             </DIAGNOSTIC>)
 
         Assert.Equal({"Registry check: System: Keys listed!",
                       "Registry check: Exists: Unknown search type!",
                       "Resource check: Library: ElreTiaTest.Gac v1.0.0.0 missing!",
-                      "File check: Ini: File/directory found!"}, rows(ctl).Skip(2))
+                      "File check: Ini: File/directory found!",
+                      "File check: Folder: File/directory found!"}, rows(ctl).Skip(2))
         Dim report As XElement = XElement.Load(reportPath("Branches"))
         Assert.Equal("system = yes", report.<REGCHECK_RESULT>.<REGCHECK>.<KEY>.<FOUND_VALUE>.Value)
         Assert.Equal({"Keys listed", "Unknown search type"}, report.<REGCHECK_RESULT>.<REGCHECK>.<RESULT>.Select(Function(r) r.Value))
