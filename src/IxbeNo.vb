@@ -243,7 +243,6 @@ Public Class IxbeNo
         Me.Update()
 
         Dim searchPath As String
-        Dim result As String = ""
 
         regResult.Add("<REGCHECK>")
         regResult.Add("<NAME>" & SecurityElement.Escape(node.Item("NAME").InnerText) & "</NAME>")
@@ -363,7 +362,6 @@ Public Class IxbeNo
         Me.P_pan.Controls.Add(scanItem)
         Me.Update()
 
-        Dim searchPath As String = ""
         Dim found As Boolean = False
 
         gacResult.Add("<GACCHECK>")
@@ -429,7 +427,6 @@ Public Class IxbeNo
         Me.Update()
 
         Dim searchPath As String
-        Dim result As String = ""
 
         fileResult.Add("<FILECHECK>")
         fileResult.Add("<NAME>" & SecurityElement.Escape(node.Item("NAME").InnerText) & "</NAME>")
