@@ -226,12 +226,12 @@ Public Class IxbeNo
                 Me.L_result.Visible = True
             Else
                 ' XML configuration file does not exist
-                Call setError("Error diagnosting" & Chr(13) & Chr(10) & "- FileMissingException: " & appPath & "Diag" & progName & ".xml")
+                Call setError("Error diagnosting" & vbCrLf & "- FileMissingException: " & appPath & "Diag" & progName & ".xml")
             End If
         Catch ex As Exception
             ' An exception from any check lands here, so the remaining checks are skipped and
             ' makeXML is never reached. No partial report is written.
-            Call setError("Error diagnosting" & Chr(13) & Chr(10) & "- " & ex.Message)
+            Call setError("Error diagnosting" & vbCrLf & "- " & ex.Message)
         End Try
     End Sub
 
@@ -267,7 +267,7 @@ Public Class IxbeNo
                 ' but not "Current User".
                 Case Else
                     ' Throw exception, unexpected location
-                    Throw New Exception("Error checking registry key/keys." & Chr(13) & Chr(10) & "- Unknown location.")
+                    Throw New Exception("Error checking registry key/keys." & vbCrLf & "- Unknown location.")
             End Select
 
             ' Get the path
@@ -605,7 +605,7 @@ Public Class IxbeNo
         Catch ex As Exception
             ' An empty xmlResult is the failure signal that scanFromXML checks after this call.
             xmlResult = ""
-            MsgBox("Error printing result" & Chr(13) & Chr(10) & "- " & ex.Message)
+            MsgBox("Error printing result" & vbCrLf & "- " & ex.Message)
         End Try
     End Sub
 
@@ -614,7 +614,7 @@ Public Class IxbeNo
             ' Open result folder
             Process.Start(dataPath & "Diagnostic\")
         Catch ex As Exception
-            MsgBox("Error sending results" & Chr(13) & Chr(10) & "- " & ex.Message)
+            MsgBox("Error sending results" & vbCrLf & "- " & ex.Message)
         End Try
     End Sub
 
@@ -623,7 +623,7 @@ Public Class IxbeNo
             ' Show XML result
             Process.Start(xmlResult)
         Catch ex As Exception
-            MsgBox("Error showing results" & Chr(13) & Chr(10) & "- " & ex.Message)
+            MsgBox("Error showing results" & vbCrLf & "- " & ex.Message)
         End Try
     End Sub
 
