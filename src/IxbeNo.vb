@@ -537,7 +537,7 @@ Public Class IxbeNo
             Dim resultWriter As StreamWriter
 
             ' Get file path for result
-            xmlResult = dataPath & "Diagnostic\DiagResult" & progName & "_" & CStr((Now.Date.Year)) & "-" & CStr((Now.Date.Month)) & "-" & CStr((Now.Date.Day)) & ".xml"
+            xmlResult = dataPath & "Diagnostic\DiagResult" & progName & "_" & Now.Date.Year & "-" & Now.Date.Month & "-" & Now.Date.Day & ".xml"
 
             ' Create directory if not existing
             Dim resultDir As New DirectoryInfo(dataPath & "Diagnostic")
@@ -562,7 +562,7 @@ Public Class IxbeNo
             resultWriter.WriteLine("<APPLICATION>" & progName & "</APPLICATION>")
             resultWriter.WriteLine("<DESCRIPTION>Diagnostic result for " & progName & "</DESCRIPTION>")
             ' The date is written in the current culture's short format.
-            resultWriter.WriteLine("<DATE>" + CStr((Now.Date)) + "</DATE>")
+            resultWriter.WriteLine("<DATE>" + CStr(Now.Date) + "</DATE>")
             resultWriter.WriteLine("</INFORMATION>")
 
             ' Write system result
