@@ -377,22 +377,22 @@ Public Class IxbeNo
             Dim assemblyPath As New DirectoryInfo(root & "windows\assembly\" & node.Item("PATH").InnerText & "\" & node.Item("ASSEMBLYNAME").InnerText)
             If assemblyPath.Exists Then
                 ' Assembly GAC directory exists
-                Dim files() As DirectoryInfo
+                Dim versionDirs() As DirectoryInfo
 
                 ' List available assembly folders
-                files = assemblyPath.GetDirectories
+                versionDirs = assemblyPath.GetDirectories
                 Dim i As Integer
-                For i = 0 To files.Length - 1
-                    gacResult.Add("<FOUND>" & SecurityElement.Escape(files(i).FullName) & "</FOUND>")
+                For i = 0 To versionDirs.Length - 1
+                    gacResult.Add("<FOUND>" & SecurityElement.Escape(versionDirs(i).FullName) & "</FOUND>")
 
                     ' <VERSION> + __ + <PKEY>
-                    Dim temp As String = files(i).Name
+                    Dim version As String = versionDirs(i).Name
 
                     ' <VERSION>
-                    temp = temp.Substring(0, temp.IndexOf("__"))
+                    version = version.Substring(0, version.IndexOf("__"))
                     ' found only ever turns True inside the loop. One matching folder is enough,
                     ' whatever the others hold.
-                    If temp = node.Item("REQUIREDVERSION").InnerText Then
+                    If version = node.Item("REQUIREDVERSION").InnerText Then
                         ' Correct vesion found
                         found = True
                     End If
@@ -445,10 +445,10 @@ Public Class IxbeNo
             ' Check for search type
             If (node.Item("SEARCH_TYPE").InnerText = "List files") Then
                 ' *** List files ***
-                Dim filePath As New DirectoryInfo(searchPath)
-                If filePath.Exists Then
+                Dim dirPath As New DirectoryInfo(searchPath)
+                If dirPath.Exists Then
                     ' Call the function to list directories and files
-                    Call scanDir(filePath)
+                    Call scanDir(dirPath)
 
                     ' Add information about files listed
                     Call scanItem.setInfo(ScanElement.scanStatus.Info, "Files listed!")
