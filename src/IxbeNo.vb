@@ -373,7 +373,7 @@ Public Class IxbeNo
             ' Get assembly path, using raw string, this must be done due to the organization of
             ' the GAC (global assembly cache), no other way ..
 
-            ' <root>\windows\assembly\ + <PATH> + \ + <ASSEMBLY_NAME> + __ + <VERSION> + __ + <PKEY> + \ + <ASSEMBLY_NAME>.dll
+            ' <root>\windows\assembly\ + <PATH> + \ + <ASSEMBLY_NAME> + \ + <VERSION> + __ + <PKEY> + \ + <ASSEMBLY_NAME>.dll
             Dim assemblyPath As New DirectoryInfo(root & "windows\assembly\" & node.Item("PATH").InnerText & "\" & node.Item("ASSEMBLYNAME").InnerText)
             If assemblyPath.Exists Then
                 ' Assembly GAC directory exists
@@ -437,8 +437,8 @@ Public Class IxbeNo
             ' Get the path
             searchPath = node.Item("PATH").InnerText
             ' Placeholders are replaced literally and no separator is added. With root "C:\",
-            ' "%Windows%System32\x.dll" becomes "C:\windows\System32\x.dll", so PATH must supply
-            ' its own separator after the placeholder.
+            ' "%Windows%System32\x.dll" becomes "C:\windows\System32\x.dll". The program files
+            ' folder has no trailing separator, so PATH must supply its own after %ProgramFiles%.
             searchPath = searchPath.Replace("%ProgramFiles%", My.Computer.FileSystem.SpecialDirectories.ProgramFiles)
             searchPath = searchPath.Replace("%Windows%", root & "windows\")
 
